@@ -20,6 +20,13 @@ Partial Public Class frmNotePic
         AddHandler pnlTop.MouseDown, AddressOf pnlTop_MouseDown
     End Sub
 
+    Private Sub pnlTop_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        mouse_offset = New Point(-e.X, -e.Y)
+        frmOffsetLeft = Me.Left
+        frmOffsetTop = Me.Top
+        frmName = Me.Name
+    End Sub
+
     Private Sub pnlTop_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pnlTop.MouseMove
         If (e.Button = Windows.Forms.MouseButtons.Left) Then
             Dim sPnt As Point = MousePosition

@@ -5,7 +5,7 @@ Imports System.IO
 Imports System.Xml
 
 
-Public Class clsPrompt
+Public Class clsXMLDataBase
 
     ''' <summary>
     ''' Returns one row per matching element and one column per name in Cols, in Cols order.
@@ -124,5 +124,105 @@ Public Class clsPrompt
             Return Nothing
         End Try
     End Function
+
+    Public Shared Function SelectQuery(ByVal TableName As String, ByVal WhereKey As String, ByVal WhereVal As String, ByVal Cols As String) As String(,)
+        Return New clsXMLDataBase().SelectQuery(clsShared.EventXmlFile, TableName, WhereKey, WhereVal, Cols)
+    End Function
+
+    Public Shared Function SelectAllQuery(ByVal TableName As String, ByVal Cols As String) As String(,)
+        Return New clsXMLDataBase().SelectAllQuery(clsShared.EventXmlFile, TableName, Cols)
+    End Function
+
+    ''' <summary>
+    ''' Appends a record: Vals split on Chr(1) in Cols order. Without an ID in Cols it gets the
+    ''' table's highest ID + 1, and without Modified it is stamped with now.
+    ''' </summary>
+    Public Shared Sub InsertNode(ByVal TableName As String, ByVal Cols As String, ByVal Vals As String)
+        AddNode(TableName, Cols, Vals, True)
+    End Sub
+
+    ''' <summary>
+    ''' Like InsertNode, but with no Modified stamp, so the next synchronization stamps and sends it.
+    ''' </summary>
+    Public Shared Sub InsertNodeAtEnd(ByVal TableName As String, ByVal Cols As String, ByVal Vals As String)
+        AddNode(TableName, Cols, Vals, False)
+    End Sub
+
+    Private Shared Sub AddNode(ByVal TableName As String, ByVal Cols As String, ByVal Vals As String, ByVal blnStamp As Boolean)
+        Dim info As New FileInfo(clsShared.EventXmlFile)
+        If (Not info.Exists) OrElse info.Length < 59 Then
+            ' The same 59 bytes clsSynchronize.CreateSyncFile writes.
+            File.WriteAllText(clsShared.EventXmlFile, "<?xml version=""1.0"" encoding=""utf-8""?>" & vbCrLf & "<Vluke>" & vbCrLf & "</Vluke>" & vbCrLf)
+        End If
+
+        Dim xmlDoc As New XmlDocument
+        xmlDoc.Load(clsShared.EventXmlFile)
+        Dim ColList() As String = Split(Cols, ",")
+        Dim ValList() As String = Split(Vals, Chr(1))
+        Dim NewElement As XmlElement = xmlDoc.CreateElement(TableName)
+
+        If Array.IndexOf(ColList, "ID") < 0 Then
+            Dim intMax As Integer = 0
+            For Each xmlNode As XmlNode In xmlDoc.SelectNodes("/Vluke/" & TableName)
+                intMax = Math.Max(intMax, CInt(Val(xmlNode.Attributes("ID").Value)))
+            Next
+            NewElement.SetAttribute("ID", CStr(intMax + 1))
+        End If
+        For n As Integer = 0 To UBound(ColList)
+            NewElement.SetAttribute(ColList(n), ValList(n))
+        Next
+        If blnStamp AndAlso Array.IndexOf(ColList, "Modified") < 0 Then
+            NewElement.SetAttribute("Modified", Format(Now, "MM/dd/yyyy HH:mm:ss"))
+        End If
+
+        xmlDoc.DocumentElement.AppendChild(NewElement)
+        xmlDoc.Save(clsShared.EventXmlFile)
+    End Sub
+
+    ''' <summary>
+    ''' Sets the named attributes of record ID; Modified becomes now unless Cols holds it.
+    ''' </summary>
+    Public Shared Sub UpdateNode(ByVal TableName As String, ByVal ID As String, ByVal Cols As String, ByVal Vals As String)
+        Dim xmlDoc As New XmlDocument
+        xmlDoc.Load(clsShared.EventXmlFile)
+        Dim UpdateElement As XmlElement = CType(xmlDoc.SelectSingleNode("/Vluke/" & TableName & "[@ID=""" & ID & """]"), XmlElement)
+        If UpdateElement Is Nothing Then Return
+
+        Dim ColList() As String = Split(Cols, ",")
+        Dim ValList() As String = Split(Vals, Chr(1))
+        For n As Integer = 0 To UBound(ColList)
+            UpdateElement.SetAttribute(ColList(n), ValList(n))
+        Next
+        If Array.IndexOf(ColList, "Modified") < 0 Then
+            UpdateElement.SetAttribute("Modified", Format(Now, "MM/dd/yyyy HH:mm:ss"))
+        End If
+        xmlDoc.Save(clsShared.EventXmlFile)
+    End Sub
+
+    ''' <summary>
+    ''' blnSync False is a user's delete: with a SyncUser set, the record first goes to the web
+    ''' marked "***deleted***". True is the synchronization's own removal, local only.
+    ''' </summary>
+    Public Shared Sub RemoveNode(ByVal TableName As String, ByVal ID As String, ByVal blnSync As Boolean)
+        If Not blnSync AndAlso Len(New clsXMLCfgFile(clsShared.ConfigXmlFile).GetSingleItem("SyncUser")) > 0 Then
+            Dim strCols As String = "ID,Name,Address,Contact,Connection,Birthday,Modified"
+            If TableName = "Recurring" Then strCols = "ID,Description,Occurs,Month1,Date1,Year1,DayNum,Period,Time,Modified"
+            Dim row(,) As String = SelectQuery(TableName, "ID", ID, strCols)
+            If row IsNot Nothing Then
+                ' Occurs (Recurring) or Address (Contact) carries the marker.
+                row(0, 2) = "***deleted***"
+                row(0, row.GetUpperBound(1)) = Format(Now, "MM/dd/yyyy HH:mm:ss")
+                Call New clsSynchronize(False).InsertUpdate(row, TableName, True)
+            End If
+        End If
+
+        Dim xmlDoc As New XmlDocument
+        xmlDoc.Load(clsShared.EventXmlFile)
+        Dim xmlNode As XmlNode = xmlDoc.SelectSingleNode("/Vluke/" & TableName & "[@ID=""" & ID & """]")
+        If xmlNode IsNot Nothing Then
+            xmlDoc.DocumentElement.RemoveChild(xmlNode)
+            xmlDoc.Save(clsShared.EventXmlFile)
+        End If
+    End Sub
 
 End Class
