@@ -93,7 +93,7 @@ Public Class clsPrint
 
     Private Sub DoPreview()
         preDlg.WindowState = System.Windows.Forms.FormWindowState.Maximized
-        Dim PrintPrev As PrintPreviewControl = CType(preDlg.Controls(0), PrintPreviewControl)
+        Dim PrintPrev As PrintPreviewControl = preDlg.Controls.OfType(Of PrintPreviewControl)().First()
         PrintPrev.Zoom = 1
         preDlg.ShowDialog()
     End Sub
