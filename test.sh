@@ -1,0 +1,27 @@
+#!/bin/bash
+# Installs what is missing, builds, starts the web stand-in for the tests and runs them under
+# Mono inside xvfb-run. Ends with a line "N passed, N failed".
+cd "$(dirname "$0")"
+need=""
+for p in mono-devel xvfb xauth xdg-utils cups printer-driver-cups-pdf; do
+  dpkg -s $p >/dev/null 2>&1 || need="$need $p"
+done
+if [ -n "$need" ]; then
+  apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $need >/dev/null || exit 1
+fi
+dotnet build stubs -nologo -v q || exit 1
+dotnet build tests -nologo -v q || exit 1
+
+data=$(mktemp -d)
+echo "tester:secret" > "$data/accounts.txt"
+mono stubs/bin/Debug/net48/ValdefenServer.exe 8765 "$data" > "$data/server.log" 2>&1 &
+trap "kill $! 2>/dev/null" EXIT
+sleep 2
+export VALDEFEN_STUB_URI=http://127.0.0.1:8765/sam/ VALDEFEN_STUB_DATA="$data"
+
+runner=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
+MONO_IOMAP=all xvfb-run -a mono "$runner" tests/bin/Debug/net48/Valdefen.Tests.dll -noappdomain | tee "$data/out.txt"
+rc=${PIPESTATUS[0]}
+sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/p' "$data/out.txt" |
+  { read total errors failed skipped; echo "$((total - errors - failed - skipped)) passed, $((failed + errors)) failed, ${skipped:-0} skipped"; }
+exit $rc

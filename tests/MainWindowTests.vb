@@ -1,0 +1,102 @@
+''' <summary>
+''' The jobs the main window starts, worked through its menus and the editors' own controls.
+''' </summary>
+Public Class MainWindowTests
+    Inherits TestData
+
+    ' Feb 29 would make the contacts editor show its leap-day message.
+    Private ReadOnly mdtBirthday As Date = If(Today.Month = 2 AndAlso Today.Day = 29, Today.AddDays(1), Today)
+
+    Private Sub AddWeeklyEvent(ByVal frmMain As frmEvents)
+        frmMain.cmdEdit.PerformClick()
+        Dim frm As frmEditEvents = OpenForm(Of frmEditEvents)()
+        frm.cmdAddNew.PerformClick()
+        frm.txtEvent.Text = "Team meeting"
+        frm.cboEvType.Text = "week"
+        frm.cboWeek.SelectedIndex = Today.DayOfWeek
+        frm.cmdSave.PerformClick()
+    End Sub
+
+    Private Sub AddBirthday(ByVal frmMain As frmEvents)
+        frmMain.ContactsToolStripMenuItem.PerformClick()
+        Dim frm As frmEditContacts = OpenForm(Of frmEditContacts)()
+        frm.txtName.Text = "Ann Lee"
+        frm.cboMth.SelectedIndex = mdtBirthday.Month
+        frm.cboDate.Text = mdtBirthday.Day.ToString
+        frm.cmdSave.PerformClick()
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub EventsEditorAddsAWeeklyEventToTheWeekAndClosesFromTheMainButton()
+        Dim frmMain As frmEvents = StartMain("Home")
+        AddWeeklyEvent(frmMain)
+
+        Assert.Contains(">Team meeting<", Listed(Today))
+        Assert.DoesNotContain("Team meeting", Listed(Today.AddDays(1)))
+        Assert.StartsWith("Close", frmMain.cmdEdit.Text)
+        Assert.False(frmMain.EventsToolStripMenuItem.Enabled)
+        frmMain.cmdEdit.PerformClick()
+        Assert.Equal("&Events...", frmMain.cmdEdit.Text)
+        Assert.True(frmMain.EventsToolStripMenuItem.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ContactsEditorAddsABirthdayThatShowsInTheWeekAndTheMonthView()
+        Dim frmMain As frmEvents = StartMain("Home")
+        AddBirthday(frmMain)
+        Assert.Contains(">Ann Lee's birthday<", Listed(mdtBirthday))
+
+        frmMain.MonthToolStripMenuItem.PerformClick()
+        Dim frm As frmQuikMonth = OpenForm(Of frmQuikMonth)()
+        Assert.Equal(Color.DarkRed, frm.Controls(mdtBirthday.Month & "/" & mdtBirthday.Day & "/" & mdtBirthday.Year).BackColor)
+        If mdtBirthday = Today Then Assert.Contains("Ann Lee's birthday", frm.txtEvnt.Text)
+    End Sub
+
+    <Fact>
+    Public Sub EventsAndContactsSurviveARestart()
+        AddWeeklyEvent(StartMain("Home"))
+        AddBirthday(clsShared.EventForm)
+        clsShared.EventForm.Close()
+        Dispose()
+
+        StartMain("Home")
+        Assert.Contains("Team meeting", Listed(Today))
+        Assert.Contains("Ann Lee's birthday", Listed(mdtBirthday))
+    End Sub
+
+    <Fact>
+    Public Sub NamesComboSwitchesTheDataSetAndKeepsTheDaysBackup()
+        clsXMLDataBase.InsertNode("Recurring", "Description,Occurs", Vals("Home chore|day"))
+        Dim frmMain As frmEvents = StartMain("Home", "Work")
+        Assert.True(IO.File.Exists(clsShared.DataDirectory & "\Home " & Format(Today, "yyyy-MM-dd") & ".bak"))
+
+        frmMain.cboNames.SelectedItem = "Work"
+        Assert.Equal(clsShared.DataDirectory & "\Work.xml", clsShared.EventXmlFile)
+        Assert.Equal("Work", New clsXMLCfgFile(clsShared.ConfigXmlFile).GetSingleItem("SelectedName"))
+        Assert.DoesNotContain("Home chore", Listed(Today))
+
+        Dim frm As New frmRestore
+        frm.EventsName = "Home"
+        frm.Show()
+        Assert.EndsWith(" - Home " & Format(Today, "yyyy-MM-dd") & ".bak", frm.cboFiles.Items(0))
+    End Sub
+
+    <Fact>
+    Public Sub TipsShowTheirText()
+        StartMain("Home").TipsToolStripMenuItem.PerformClick()
+        Assert.Contains("Things You Should Know", OpenForm(Of frmTips)().RichTextBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub IceBlueOptionIsSavedAndColoursTheButtons()
+        Dim frmMain As frmEvents = StartMain("Home")
+        frmMain.IceBlueToolStripMenuItem.PerformClick()
+
+        Assert.Equal("True", New clsXMLCfgFile(clsShared.ConfigXmlFile).GetSingleItem("IceBlue"))
+        Assert.Equal(Color.AliceBlue, frmMain.cmdEdit.BackColor)
+        frmMain.IceBlueToolStripMenuItem.PerformClick()
+        Assert.Equal("False", New clsXMLCfgFile(clsShared.ConfigXmlFile).GetSingleItem("IceBlue"))
+    End Sub
+
+End Class
