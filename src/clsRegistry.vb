@@ -417,7 +417,7 @@ Public Class clsRegistry
             objWebPage = Nothing
 
             'Bring it up for the user to review
-            Process.Start(strFileName, String.Empty)
+            OpenPage(strFileName)
         Catch ex As Exception
             MsgBox("Error occurred while previewing web page: " & ex.Message)
             Log("Error occurred while previewing web page: " & ex.Message, True)
@@ -557,7 +557,7 @@ Public Class clsRegistry
             Else
                 'start web browser with web page
                 strURL = Replace(UriPrefix, "/sam", "/registry", , , CompareMethod.Binary) & objCfg.GetSingleItem("SyncUser") & ".php"
-                Process.Start(strURL, String.Empty)
+                OpenPage(strURL)
             End If
         Catch ex As Exception
             MsgBox("Connect failed. Unable to upload web page: " & ex.Message)

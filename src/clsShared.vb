@@ -92,6 +92,18 @@ Public Module clsShared
         Next
     End Sub
 
+    ''' <summary>
+    ''' Opens a page or file as the desktop does. Mono's shell execute finds no handler for one, so
+    ''' there xdg-open is started with the path as Linux writes it.
+    ''' </summary>
+    Public Sub OpenPage(ByVal strPage As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & strPage.Replace("\", "/") & """")
+        Else
+            Process.Start(strPage, String.Empty)
+        End If
+    End Sub
+
     Public Function FileDate(ByVal strPath As String) As Date
         Return IO.File.GetLastWriteTime(strPath)
     End Function
