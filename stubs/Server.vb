@@ -25,6 +25,7 @@ Module Server
 
         Dim listener As New HttpListener
         listener.Prefixes.Add("http://127.0.0.1:" & strPort & "/")
+        listener.Prefixes.Add("http://localhost:" & strPort & "/")
         listener.Start()
         Console.WriteLine("Valdefen web stand-in on http://127.0.0.1:" & strPort & "/, data in " & mstrData)
         Do
