@@ -20,8 +20,9 @@ sleep 2
 export VALDEFEN_STUB_URI=http://127.0.0.1:8765/sam/ VALDEFEN_STUB_DATA="$data"
 
 runner=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
-# Output goes to a file: pages the tests open are handed to xdg-open, whose children may outlive the run.
-MONO_IOMAP=all xvfb-run -a mono "$runner" tests/bin/Debug/net48/Valdefen.Tests.dll -noappdomain > "$data/out.txt" 2>&1 < /dev/null
+# The pages the tests open go to an xdg-open that opens nothing, so no browser starts.
+mkdir -p "$data/bin" && printf '#!/bin/sh\nexit 0\n' > "$data/bin/xdg-open" && chmod +x "$data/bin/xdg-open"
+PATH="$data/bin:$PATH" MONO_IOMAP=all timeout 1200 xvfb-run -a mono "$runner" tests/bin/Debug/net48/Valdefen.Tests.dll -noappdomain > "$data/out.txt" 2>&1 < /dev/null
 rc=$?
 cat "$data/out.txt"
 sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/p' "$data/out.txt" |
