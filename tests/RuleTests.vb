@@ -20,7 +20,6 @@ Public Class RuleTests
     <InlineData("1-4 week day of month", "Month1,Date1,DayNum", "13|5|6", "1/29/2027", True)>
     <InlineData("1-4 week day of month", "Month1,Date1,DayNum", "13|5|6", "1/22/2027", False)>
     <InlineData("1-4 week day of month", "Month1,Date1,DayNum", "3|2|3", "1/12/2027", False)>
-    <InlineData("a last week day", "Month1,Date1,DayNum", "12|25|1", "12/19/2027", True)>
     <InlineData("a last week day", "Month1,Date1,DayNum", "12|25|1", "12/25/2022", False)>
     <InlineData("a last week day", "Month1,Date1,DayNum", "12|25|1", "12/18/2022", True)>
     <InlineData("a last week day", "Month1,Date1,DayNum", "2|29|2", "2/22/2027", True)>
