@@ -157,6 +157,7 @@ Public Class clsPrint
 
             Dim stringFormat As New StringFormat()
             stringFormat.Trimming = StringTrimming.Word
+            stringFormat.FormatFlags = StringFormatFlags.NoClip
 
             Dim stringBounds As SizeF = mpgr.MeasureString(mstrPrintTxt(mintPrintIndex), myfont, layOutArea, stringFormat)
 
