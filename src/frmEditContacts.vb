@@ -441,7 +441,7 @@ Public Class frmEditContacts
 			lstSel.SelectedIndex = intCtr
 			Dim intSearch As Integer = lstSel.Text.IndexOf(txtSearch.Text, StringComparison.OrdinalIgnoreCase)
 			If intSearch >= 0 Then
-				gblnIsAutoClick = False
+				DoSelection()
 				Exit Sub
 			End If
 		Next

@@ -54,6 +54,18 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub ContactsSearchBoxShowsTheContactItHighlights()
+        AddBirthday(StartMain("Home"))
+        clsShared.EventForm.ContactsToolStripMenuItem.PerformClick()
+        Dim frm As frmEditContacts = OpenForm(Of frmEditContacts)()
+        frm.cmdAddNew.PerformClick()
+        frm.txtName.Text = "Bob Smith"
+        frm.cmdSave.PerformClick()
+        frm.txtSearch.Text = "ann"
+        Assert.Equal("Ann Lee", frm.txtName.Text)
+    End Sub
+
+    <Fact>
     Public Sub EventsAndContactsSurviveARestart()
         AddWeeklyEvent(StartMain("Home"))
         AddBirthday(clsShared.EventForm)
