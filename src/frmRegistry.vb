@@ -13,14 +13,18 @@ Public Class frmRegistry
     Private Sub frmRegistry_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         cmdMin.Visible = False
         clsShared.SetTheme(Me)
-        For Each txt As TextBox In New TextBox() {txtHeading, txtSubHeading, txtPicFile, txtAccess}
-            txt.Text = mobjRegistry.GetSingleAttribute(Split(txt.Tag, ",")(0), Split(txt.Tag, ",")(1), String.Empty)
-        Next
+        ShowPageTexts()
         ' The stores that clsRegistry has a picture for.
         cboStore.Items.AddRange(New Object() {"Super Store", "the Bay", "Canadian Tire", "Sears", "Home Depot", "Michaels", "Rona", "Walmart", "Zellers", "IKEA", "Toys r Us", "Babies r Us", "Chapters", "Mountain Equipment Co-op", "which ever"})
         cboHeading.Items.AddRange(WebPageHeadings)
         cboHeading.SelectedIndex = 0
         mblnLoading = False
+    End Sub
+
+    Private Sub ShowPageTexts()
+        For Each txt As TextBox In New TextBox() {txtHeading, txtSubHeading, txtPicFile, txtAccess}
+            txt.Text = mobjRegistry.GetSingleAttribute(Split(txt.Tag, ",")(0), Split(txt.Tag, ",")(1), String.Empty)
+        Next
     End Sub
 
     Private Sub PageText_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtHeading.TextChanged, txtSubHeading.TextChanged, txtPicFile.TextChanged, txtAccess.TextChanged
@@ -85,7 +89,15 @@ Public Class frmRegistry
     End Sub
 
     Private Sub cmdRetrieve_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRetrieve.Click
-        If mobjRegistry.RetrievePage() Then MsgBox("The published wish list was retrieved.")
+        If Not mobjRegistry.RetrievePage() Then Exit Sub
+        ' The retrieved file becomes the wish list that the editor, Preview and Publish work on.
+        My.Computer.FileSystem.CopyFile(DataDirectory & "\" & New clsXMLCfgFile(ConfigXmlFile).GetSingleItem("SyncUser") & ".xml", DataDirectory & "\Registry.xml", True)
+        mobjRegistry = New clsRegistry
+        mblnLoading = True
+        ShowPageTexts()
+        mblnLoading = False
+        FillItems()
+        MsgBox("The published wish list was retrieved.")
     End Sub
 
 End Class
