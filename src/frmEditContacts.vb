@@ -111,7 +111,7 @@ Public Class frmEditContacts
 				txtAddress.Text = strArr(0, 1)
 				txtContact.Text = strArr(0, 2)
 				txtRelation.Text = strArr(0, 3)
-				If strArr(0, 4) IsNot Nothing Then
+				If Len(strArr(0, 4)) > 0 Then
 					' The month is set before the day because changing the month refills the day
 					' list. The first three characters are always the month abbreviation.
 					cboMth.Text = strArr(0, 4).Substring(0, 3)

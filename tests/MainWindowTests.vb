@@ -54,6 +54,16 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub ContactsEditorSavesAFirstContactWithNoBirthday()
+        StartMain("Home").ContactsToolStripMenuItem.PerformClick()
+        Dim frm As frmEditContacts = OpenForm(Of frmEditContacts)()
+        frm.txtName.Text = "Carol Jones"
+        frm.cmdSave.PerformClick()
+        Assert.Equal("Jones Carol", frm.lstSel.Text)
+        Assert.Equal("Carol Jones", frm.txtName.Text)
+    End Sub
+
+    <Fact>
     Public Sub ContactsSearchBoxShowsTheContactItHighlights()
         AddBirthday(StartMain("Home"))
         clsShared.EventForm.ContactsToolStripMenuItem.PerformClick()
