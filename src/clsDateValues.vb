@@ -25,8 +25,8 @@ Public Class clsDateValues
             End If
             lstrTmp = clsShared.SafeString(lstrTmp)
             ' The link target holds only the shortened name or description, while the visible text
-            ' keeps the full entry.
-            rstrMsg = rstrMsg + "<li><a href='about:" & lstrTmp & "'>" & vstrText & "</a></li>"
+            ' keeps the full entry, encoded as HTML text.
+            rstrMsg = rstrMsg + "<li><a href='about:" & lstrTmp & "'>" & System.Net.WebUtility.HtmlEncode(vstrText) & "</a></li>"
         Else
             rstrMsg = "<b>" + vstrText + "</b><ol>"
         End If
@@ -276,9 +276,9 @@ Public Class clsDateValues
 
                     ' Built with the searched year, so the entry repeats every year.
                     onDate = clsShared.ConvertEn_US_ToDate(TestStr(I, 1) + "," + TestStr(I, 2) + "," + searchDay.Year.ToString)
-                    ' Checks the seven days before onDate, nearest first. A weekday appears
-                    ' exactly once in any seven days, so there is at most one candidate per row.
-                    For lrecWeekDay = -1 To -7 Step -1
+                    ' Checks onDate and the six days before it, nearest first, as the events
+                    ' editor does, so a target on the wanted weekday is the day itself.
+                    For lrecWeekDay = 0 To -6 Step -1
                         ' Find the last week day of the month 
                         If (CInt(onDate.AddDays(lrecWeekDay).DayOfWeek) + 1) = CInt(TestStr(I, 3)) Then
 

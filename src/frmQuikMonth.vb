@@ -128,20 +128,20 @@ Public Class frmQuikMonth
         If myLastBefore IsNot Nothing Then
             bol = False
             For i = 0 To UBound(myLastBefore)
-                ' Only the first February row with a day of 29 or more is rewritten, to 28 or 29
-                ' for the shown year, so that the date built below exists. The write goes into the
+                ' Each February row with a day of 29 or more is rewritten, to 28 or 29 for the
+                ' shown year, so that the date built below exists. The write goes into the
                 ' cached array, so the changed day stays for every later call on this form.
-                If Not bol AndAlso Val(myLastBefore(i, 1)) >= 29 AndAlso Val(myLastBefore(i, 0)) = 2 Then
+                If Val(myLastBefore(i, 1)) >= 29 AndAlso Val(myLastBefore(i, 0)) = 2 Then
                     'look here
                     myLastBefore(i, 1) = Date.DaysInMonth(eventDay.Year, 2).ToString
                     bol = True
                 End If
                 'If last target day is different in different year it will be in the list once or twice in a four-year period
                 eventL = clsShared.ConvertEn_US_ToDate(myLastBefore(i, 0) & "," & myLastBefore(i, 1) & "," & eventDay.Year.ToString)
-                ' A hit is the given weekday that falls 1 to 7 days before the target date, never
-                ' the target itself. For example, a Friday target with DayNum 6 (Friday) gives the
-                ' Friday one week earlier.
-                For j As Integer = -1 To -7 Step -1
+                ' A hit is the given weekday on the target date or up to 6 days before it, as the
+                ' events editor has it. For example, a Friday target with DayNum 6 (Friday) gives
+                ' that Friday.
+                For j As Integer = 0 To -6 Step -1
                     If eventL.AddDays(j).DayOfWeek + 1 = CInt(myLastBefore(i, 2)) AndAlso eventDay.CompareTo(eventL.AddDays(j)) = 0 Then
                         Return True
                     End If
@@ -297,17 +297,16 @@ Public Class frmQuikMonth
             If results IsNot Nothing Then
                 bol = False
                 For i = 0 To UBound(results)
-                    If Not bol AndAlso Val(results(i, 2)) >= 29 AndAlso Val(results(i, 1)) = 2 Then
+                    If Val(results(i, 2)) >= 29 AndAlso Val(results(i, 1)) = 2 Then
                         'look here
                         results(i, 2) = Date.DaysInMonth(searchDay.Year, 2).ToString
                         bol = True
                     End If
                     'If last target day is different in different year it will be in the list once or twice in a four-year period
                     eventL = clsShared.ConvertEn_US_ToDate(results(i, 1) & "," & results(i, 2) & "," & searchDay.Year.ToString)
-                    ' Only the nearest earlier day with the wanted weekday is tested, then the
-                    ' loop exits. Within seven days each weekday occurs once, so this matches the
-                    ' CheckDates rule.
-                    For j As Integer = -1 To -7 Step -1
+                    ' Only the nearest day, on or before the target, with the wanted weekday is
+                    ' tested, then the loop exits, as in CheckDates.
+                    For j As Integer = 0 To -6 Step -1
                         If eventL.AddDays(j).DayOfWeek + 1 = CInt(results(i, 3)) Then
                             If searchDay.CompareTo(eventL.AddDays(j)) = 0 Then
                                 If Len(results(i, 4)) > 0 Then

@@ -45,7 +45,7 @@ Public Class MainWindowTests
     Public Sub ContactsEditorAddsABirthdayThatShowsInTheWeekAndTheMonthView()
         Dim frmMain As frmEvents = StartMain("Home")
         AddBirthday(frmMain)
-        Assert.Contains(">Ann Lee's birthday<", Listed(mdtBirthday))
+        Assert.Contains(">Ann Lee&#39;s birthday<", Listed(mdtBirthday))
 
         frmMain.MonthToolStripMenuItem.PerformClick()
         Dim frm As frmQuikMonth = OpenForm(Of frmQuikMonth)()
@@ -84,7 +84,7 @@ Public Class MainWindowTests
 
         StartMain("Home")
         Assert.Contains("Team meeting", Listed(Today))
-        Assert.Contains("Ann Lee's birthday", Listed(mdtBirthday))
+        Assert.Contains("Ann Lee&#39;s birthday", Listed(mdtBirthday))
     End Sub
 
     <Fact>

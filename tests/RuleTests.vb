@@ -20,8 +20,8 @@ Public Class RuleTests
     <InlineData("1-4 week day of month", "Month1,Date1,DayNum", "13|5|6", "1/29/2027", True)>
     <InlineData("1-4 week day of month", "Month1,Date1,DayNum", "13|5|6", "1/22/2027", False)>
     <InlineData("1-4 week day of month", "Month1,Date1,DayNum", "3|2|3", "1/12/2027", False)>
-    <InlineData("a last week day", "Month1,Date1,DayNum", "12|25|1", "12/25/2022", False)>
-    <InlineData("a last week day", "Month1,Date1,DayNum", "12|25|1", "12/18/2022", True)>
+    <InlineData("a last week day", "Month1,Date1,DayNum", "12|25|1", "12/25/2022", True)>
+    <InlineData("a last week day", "Month1,Date1,DayNum", "12|25|1", "12/18/2022", False)>
     <InlineData("a last week day", "Month1,Date1,DayNum", "2|29|2", "2/22/2027", True)>
     <InlineData("2,3,4,etc. weeks", "Month1,Date1,Year1,DayNum,Period", "1|4|2027|2|2", "1/18/2027", True)>
     <InlineData("2,3,4,etc. weeks", "Month1,Date1,Year1,DayNum,Period", "1|4|2027|2|2", "1/11/2027", False)>
@@ -42,11 +42,13 @@ Public Class RuleTests
     Public Sub DayListHeadsTodayAndLinksEachEntryByItsNameAlone()
         clsXMLDataBase.InsertNode("Recurring", "Description,Occurs,Time", Vals("Call Bob's mum|day|9:05 PM"))
         clsXMLDataBase.InsertNode("Contact", "Name,Birthday", Vals("Ann Lee|" & Format(Today, "MMMd")))
+        clsXMLDataBase.InsertNode("Recurring", "Description,Occurs", Vals("<i>Pay</i> & file|day"))
         Dim strHtml As String = Listed(Today)
 
         Assert.StartsWith("<b>TODAY (" & Format(Today, "ddd  MMM d, yyyy") & ")</b><ol>", strHtml)
-        Assert.Contains("<a href='about:Ann%20Lee'>Ann Lee's birthday</a>", strHtml)
-        Assert.Contains("<a href='about:Call%20Bob%27s%20mum'>Call Bob's mum, notify me at 9:05 PM</a>", strHtml)
+        Assert.Contains("<a href='about:Ann%20Lee'>Ann Lee&#39;s birthday</a>", strHtml)
+        Assert.Contains("<a href='about:Call%20Bob%27s%20mum'>Call Bob&#39;s mum, notify me at 9:05 PM</a>", strHtml)
+        Assert.Contains("'>&lt;i&gt;Pay&lt;/i&gt; &amp; file</a>", strHtml)
         Assert.StartsWith("<b>" & Format(Today.AddDays(1), "ddd  MMM d, yyyy") & "</b>", Listed(Today.AddDays(1)))
     End Sub
 
@@ -61,10 +63,10 @@ Public Class RuleTests
         Dim frm As New frmQuikMonth
         frm.Show()
 
-        For Each intDay As Integer In New Integer() {3, 10, 11, 13, 25}
+        For Each intDay As Integer In New Integer() {3, 10, 11, 20, 25}
             Assert.Equal(Color.DarkRed, frm.Controls(dtMonth.Month & "/" & intDay & "/" & dtMonth.Year).BackColor)
         Next
-        For Each intDay As Integer In New Integer() {4, 12, 20}
+        For Each intDay As Integer In New Integer() {4, 12, 13}
             Assert.NotEqual(Color.DarkRed, frm.Controls(dtMonth.Month & "/" & intDay & "/" & dtMonth.Year).BackColor)
         Next
     End Sub
