@@ -276,8 +276,8 @@ Public Class frmEditEvents
         If Not vstrVals Is Nothing Then
             ' DoSave stores the time as "h:mm AM". The hour is the text before the colon, the
             ' minutes are the two characters after it, and AM/PM follows the space, so "9:05 PM"
-            ' gives 9, 05 and PM. With no stored time the current time fills the boxes, but the
-            ' notify box is not checked here.
+            ' gives 9, 05 and PM. With no stored time the current time fills the boxes and the
+            ' notify box is cleared.
             strHour = vstrVals(0, 7)
             If Len(strHour) > 0 Then
                 chkStartTime.Checked = True
@@ -285,6 +285,7 @@ Public Class frmEditEvents
                 cboMin.Text = strHour.Substring(strHour.IndexOf(":") + 1, 2)
                 cboAmPm.Text = strHour.Substring(strHour.IndexOf(" ") + 1)
             Else
+                chkStartTime.Checked = False
                 strHour = Format(Now, "h:mm tt")
                 cboHour.Text = strHour.Substring(0, strHour.IndexOf(":"))
                 cboMin.Text = strHour.Substring(strHour.IndexOf(":") + 1, 2)
@@ -960,10 +961,12 @@ Public Class frmEditEvents
             cboDate1.Text = dtWork.Day.ToString
             cboYear.Text = dtWork.Year.ToString
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub lstSel_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstSel.SelectedIndexChanged
         If gblnIsAutoClick Then Exit Sub
+        Dim objClicked As Object = lstSel.SelectedValue
         ' SavePrompt returns False only when the user chose to save and validation failed, and the
         ' selection is then put back. mblnIsStarting is raised so the nested SelectedIndexChanged
         ' skips the prompt.
@@ -977,6 +980,10 @@ Public Class frmEditEvents
             mblnIsStarting = False
             Exit Sub
         End If
+        ' Saving selects the saved event, so the clicked one is selected again.
+        gblnIsAutoClick = True
+        If objClicked IsNot Nothing Then lstSel.SelectedValue = objClicked
+        gblnIsAutoClick = False
         If Not mblnIsStarting And mintSelIdx = lstSel.SelectedIndex Then
             DoDates()
         ElseIf mstrEventType = cboEvType.Text Then

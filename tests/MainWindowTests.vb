@@ -34,6 +34,12 @@ Public Class MainWindowTests
 
         Assert.Contains(">Team meeting<", Listed(Today))
         Assert.DoesNotContain("Team meeting", Listed(Today.AddDays(1)))
+        ' Cancel puts back the saved event's unchecked notify box.
+        Dim frm As frmEditEvents = OpenForm(Of frmEditEvents)()
+        frm.cmdEdit.PerformClick()
+        frm.chkStartTime.Checked = True
+        frm.cmdCancel.PerformClick()
+        Assert.False(frm.chkStartTime.Checked)
         Assert.StartsWith("Close", frmMain.cmdEdit.Text)
         Assert.False(frmMain.EventsToolStripMenuItem.Enabled)
         frmMain.cmdEdit.PerformClick()
