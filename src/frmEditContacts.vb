@@ -51,11 +51,11 @@ Public Class frmEditContacts
 			End If
 		End If
 
-		' Names over 30 characters are cut to 30, then back to the last space, then "..." is
-		' added. This must match DoFillSel or the lookup below finds nothing.
+		' Names over 30 characters are cut to 30, then back to the last space if there is one,
+		' then "..." is added. This must match DoFillSel or the lookup below finds nothing.
 		If Len(strRet) > 30 Then
 			strRet = strRet.Substring(0, 30)
-			strRet = strRet.Substring(0, strRet.LastIndexOf(" ")) & "..."
+			strRet = strRet.Substring(0, If(strRet.LastIndexOf(" ") < 0, 30, strRet.LastIndexOf(" "))) & "..."
 		End If
 
 		DoFillSel()
@@ -279,16 +279,17 @@ Public Class frmEditContacts
 
 		cboDate.Items.Clear()
 		If cboMth.SelectedIndex > 0 Then
-			Dim dt As Date = Today
-			' The day count uses the current year, so February lists 29 days only in a leap year.
-			' This works because the month index equals the calendar month, with 0 being "N/A".
-			For i As Integer = 1 To Date.DaysInMonth(dt.Year, cboMth.SelectedIndex)
+			' The day count uses a leap year, so February always lists 29 days: a birthday recurs
+			' every year. This works because the month index equals the calendar month, with 0
+			' being "N/A".
+			For i As Integer = 1 To Date.DaysInMonth(2000, cboMth.SelectedIndex)
 				cboDate.Items.Add(i.ToString)
 			Next
-			' Picking day 1 by code is not treated as a user change.
+			' Picking day 1 by code is not treated as a user change; a caller's own flag is kept.
+			Dim blnAutoClick As Boolean = gblnIsAutoClick
 			gblnIsAutoClick = True
 			cboDate.SelectedIndex = 0
-			gblnIsAutoClick = False
+			gblnIsAutoClick = blnAutoClick
 		End If
 
 		If Not gblnIsAutoClick Then
@@ -364,6 +365,7 @@ Public Class frmEditContacts
 			Exit Sub
 		End If
 
+		Dim objClicked As Object = lstSel.SelectedValue
 		' A False result means the user chose to save but left the name empty, so the old
 		' selection is put back. mblnIsStarting is raised meanwhile so the nested change event
 		' skips the prompt.
@@ -378,6 +380,10 @@ Public Class frmEditContacts
 			Exit Sub
 		End If
 
+		' Saving selects the saved contact, so the clicked one is selected again.
+		gblnIsAutoClick = True
+		If objClicked IsNot Nothing Then lstSel.SelectedValue = objClicked
+		gblnIsAutoClick = False
 		DoSelection()
 
 	End Sub
@@ -498,7 +504,7 @@ Public Class frmEditContacts
 
 				If Len(strTmp) > 30 Then
 					Dim strTmp1 As String = strTmp.Substring(0, 30)
-					strNames(intCtr) = strTmp1.Substring(0, strTmp1.LastIndexOf(" ")) & "..."
+					strNames(intCtr) = strTmp1.Substring(0, If(strTmp1.LastIndexOf(" ") < 0, 30, strTmp1.LastIndexOf(" "))) & "..."
 				Else
 					strNames(intCtr) = strTmp
 				End If

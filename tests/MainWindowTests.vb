@@ -70,6 +70,19 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub ContactsEditorListsALongNameAndKeepsAFeb29Birthday()
+        clsXMLDataBase.InsertNode("Contact", "Name,Birthday", Vals("Maximilianus-Featherstonehaugh-Jones|Feb29"))
+        StartMain("Home").ContactsToolStripMenuItem.PerformClick()
+        Dim frm As frmEditContacts = OpenForm(Of frmEditContacts)()
+        Assert.Equal("Maximilianus-Featherstonehaugh...", frm.lstSel.Text)
+        Assert.Equal("29", frm.cboDate.Text)
+        frm.cmdEdit.PerformClick()
+        frm.txtAddress.Text = "1 Main St"
+        frm.cmdSave.PerformClick()
+        Assert.Equal("Feb29", clsXMLDataBase.SelectQuery("Contact", "ID", "1", "Birthday")(0, 0))
+    End Sub
+
+    <Fact>
     Public Sub ContactsSearchBoxShowsTheContactItHighlights()
         AddBirthday(StartMain("Home"))
         clsShared.EventForm.ContactsToolStripMenuItem.PerformClick()
