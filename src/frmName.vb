@@ -71,6 +71,7 @@ Public Class frmName
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        mstrName = txtName.Text
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
@@ -97,7 +98,7 @@ Public Class frmName
     End Sub
 
     ''' <summary>
-    ''' Read only in Load, so set it before the dialog is shown.
+    ''' Read in Load, so set it before the dialog is shown; OK stores the typed name in it.
     ''' </summary>
     Public Property EventsName() As String
         Get

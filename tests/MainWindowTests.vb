@@ -121,6 +121,12 @@ Public Class MainWindowTests
         frm.EventsName = "Home"
         frm.Show()
         Assert.EndsWith(" - Home " & Format(Today, "yyyy-MM-dd") & ".bak", frm.cboFiles.Items(0))
+
+        Dim frmAsk As New frmName
+        frmAsk.Show()
+        frmAsk.txtName.Text = "Office"
+        frmAsk.OK_Button.PerformClick()
+        Assert.Equal("Office", frmAsk.EventsName)
     End Sub
 
     <Fact>
