@@ -254,9 +254,8 @@ Public Class clsSynchronize
 
 			data = Myclient.UploadValues(UriPath, values)
 
-			' ASCII decoding turns every byte above 127 into "?", so non-ASCII text in server
-			' fields arrives altered.
-			svals = Split(Encoding.ASCII.GetString(data), Chr(27))
+			' The fields come back as UTF-8, as WebClient sent them.
+			svals = Split(Encoding.UTF8.GetString(data), Chr(27))
 
 			' At least one Chr(27) separator means record data. A reply without one is treated as
 			' a message, and an empty reply leaves the table untouched.
@@ -446,7 +445,7 @@ Public Class clsSynchronize
 
 			data = Myclient.UploadValues(UriPath, values)
 
-			svals = Split(Encoding.ASCII.GetString(data), Chr(27))
+			svals = Split(Encoding.UTF8.GetString(data), Chr(27))
 
 			If UBound(svals) > 0 Then
 				For m = 0 To UBound(svals)
@@ -846,7 +845,8 @@ Public Class clsSynchronize
 				clsXMLDataBase.SelectQuery("Recurring", "Description", sArray(i + 2),
 							"ID,Occurs,Month1,Date1,Year1,DayNum,Period,Time")
 
-			For x = 0 To RecurValues.GetUpperBound(0)
+			' Nothing when no local record has the server's description, and then none is checked.
+			For x = 0 To If(RecurValues Is Nothing, -1, RecurValues.GetUpperBound(0))
 				' check if name matches
 				If RecurValues(x, 1) = sArray(i + 3) AndAlso
 							RecurValues(x, 2) = sArray(i + 4) AndAlso
@@ -876,7 +876,7 @@ Public Class clsSynchronize
 							"ID,Address,Contact,Connection,Birthday")
 
 
-			For x = 0 To ContValues.GetUpperBound(0)
+			For x = 0 To If(ContValues Is Nothing, -1, ContValues.GetUpperBound(0))
 				' check if exact same contact info
 				If ContValues(x, 1) = sArray(i + 3) AndAlso
 							ContValues(x, 2) = sArray(i + 4) AndAlso
@@ -1014,8 +1014,8 @@ Public Class clsSynchronize
 		Try
 			Dim vers As String = My.Application.Info.Version.Major & "-" &
 								  My.Application.Info.Version.Minor & "-" &
-								  My.Application.Info.Version.MajorRevision & "-" &
-								  My.Application.Info.Version.MinorRevision
+								  My.Application.Info.Version.Build & "-" &
+								  My.Application.Info.Version.Revision
 
 			values.Add("vlukeversion", vers)
 
