@@ -168,11 +168,14 @@ Public Class clsRegistry
 
         requestStream.Write(bytBuffer, 0, intOffset)
         requestStream.Write(bytBoundary, 0, bytBoundary.Length)
+        requestStream.Close()
 
         Dim response As WebResponse = request.GetResponse()
         Dim responseStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(responseStream)
-        Return reader.ReadToEnd()
+        Dim strResponse As String = reader.ReadToEnd()
+        response.Close()
+        Return strResponse
     End Function
 
     Public Sub New()
@@ -269,6 +272,12 @@ Public Class clsRegistry
                         Exit For
                     End If
                 Next
+                ' An item without a description is still listed, by its ID.
+                If strRet(i) Is Nothing Then
+                    strRet(i) = strID & " - " & strDesc
+                    strID = String.Empty
+                    strDesc = String.Empty
+                End If
             Next
             'Return the IDs array
             Return strRet

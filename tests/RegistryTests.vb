@@ -44,6 +44,7 @@ Public Class RegistryTests
 
     <Fact>
     Public Sub PreviewWritesTheItemsUnderTheirHeadings()
+        Call New clsRegistry().SaveAttributes("Household", "ID,Store,Description,Link,Quantity", Vals("1|IKEA|||1"))
         Dim frm As frmRegistry = EnterWishList()
         frm.txtHeading.Text = "Sam's list"
         frm.cmdPreview.PerformClick()
