@@ -15,14 +15,14 @@ Public Class frmRestore
         If MsgBox("Do you want to replace all the data associated with the name " & _
                   mstrName & " and replace it with the data in file " & _
                     cboFiles.Text & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            clsShared.Log("all the data associated with the name " & mstrName & _
-                            " was replaced with the data in file " & cboFiles.Text)
             Try
                 ' Item text is "date - file"; the first " - " always comes from the date prefix,
                 ' and adding 3 skips it.
                 My.Computer.FileSystem.CopyFile(clsShared.DataDirectory & "\" & _
                         cboFiles.Text.Substring(cboFiles.Text.IndexOf(" - ") + 3), _
                         clsShared.EventXmlFile, True)
+                clsShared.Log("all the data associated with the name " & mstrName & _
+                                " was replaced with the data in file " & cboFiles.Text)
                 ' Set only on a successful copy; closing otherwise leaves the caller with Cancel.
                 DialogResult = Windows.Forms.DialogResult.OK
             Catch ex As Exception

@@ -22,8 +22,8 @@ Public Class frmTips
             Panel1.Controls.Add(bmpClone)
 
             If Len(strFile) = 0 Then
-                MsgBox("Could not find " & strFile.Substring(strFile.LastIndexOf("\") + 1))
-                clsShared.Log("Could not find " & strFile.Substring(strFile.LastIndexOf("\") + 1))
+                MsgBox("Could not find Tips.rtf")
+                clsShared.Log("Could not find Tips.rtf")
                 Return
             End If
 
