@@ -365,7 +365,7 @@ Public Class frmEditContacts
 			Exit Sub
 		End If
 
-		Dim objClicked As Object = lstSel.SelectedValue
+		Dim objClicked As Object = If(lstSel.SelectedIndex < 0, Nothing, lstSel.SelectedValue)
 		' A False result means the user chose to save but left the name empty, so the old
 		' selection is put back. mblnIsStarting is raised meanwhile so the nested change event
 		' skips the prompt.

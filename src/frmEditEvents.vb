@@ -966,7 +966,7 @@ Public Class frmEditEvents
 
     Private Sub lstSel_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstSel.SelectedIndexChanged
         If gblnIsAutoClick Then Exit Sub
-        Dim objClicked As Object = lstSel.SelectedValue
+        Dim objClicked As Object = If(lstSel.SelectedIndex < 0, Nothing, lstSel.SelectedValue)
         ' SavePrompt returns False only when the user chose to save and validation failed, and the
         ' selection is then put back. mblnIsStarting is raised so the nested SelectedIndexChanged
         ' skips the prompt.
