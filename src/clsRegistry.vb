@@ -315,7 +315,7 @@ Public Class clsRegistry
         'Split the comma delimited list into an array
         Dim AttrList() As String = Split(Attrs, ",")
         Dim xmlNode As XmlElement
-        Dim strVals() As String = Split(Vals, Chr(1))
+        Dim strVals() As String = Split(Vals, vbCtrlA)
         Dim i As Integer
         Dim xmlRow As XmlNode
 

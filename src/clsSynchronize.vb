@@ -74,7 +74,7 @@ Public Class clsSynchronize
 		Dim saValues() As String
 
 		saColumns = Split(Cols, ",")
-		saValues = Split(Vals, Chr(1))
+		saValues = Split(Vals, vbCtrlA)
 
 		RecordNode = mxmlSyncDoc.DocumentElement.SelectSingleNode("/Vluke")
 
@@ -83,7 +83,7 @@ Public Class clsSynchronize
 
 		NewElement.SetAttribute("ID", ID)
 
-		' Vals needs at least one Chr(1)-separated part per column, or this throws. Chr(1) is the
+		' Vals needs at least one vbCtrlA-separated part per column, or this throws. vbCtrlA is the
 		' separator so field values can hold commas.
 		For n = 0 To UBound(saColumns)
 			NewElement.SetAttribute(saColumns(n), saValues(n))
@@ -115,7 +115,7 @@ Public Class clsSynchronize
 		Dim saValues() As String
 
 		saColumns = Split(Cols, ",")
-		saValues = Split(Vals, Chr(1))
+		saValues = Split(Vals, vbCtrlA)
 
 		' Get the element matching the string ID
 		UpdateNode = _
@@ -267,7 +267,7 @@ Public Class clsSynchronize
 						' below, even when the user later declines the change.
 						UpdateNodeSync("Recurring", svals(m + 1),
 									   "Description,Occurs,Month1,Date1,Year1,DayNum,Period,Time,Modified",
-									   svals(m + 2) & Chr(1) & svals(m + 3) & Chr(1) & svals(m + 4) & Chr(1) & svals(m + 5) & Chr(1) & svals(m + 6) & Chr(1) & svals(m + 7) & Chr(1) & svals(m + 8) & Chr(1) & svals(m + 9) & Chr(1) & svals(m + 10))
+									   svals(m + 2) & vbCtrlA & svals(m + 3) & vbCtrlA & svals(m + 4) & vbCtrlA & svals(m + 5) & vbCtrlA & svals(m + 6) & vbCtrlA & svals(m + 7) & vbCtrlA & svals(m + 8) & vbCtrlA & svals(m + 9) & vbCtrlA & svals(m + 10))
 
 						name = svals(m + 2)
 						If Len(name) > 50 Then name = name.Substring(0, 50) & "..."
@@ -328,7 +328,7 @@ Public Class clsSynchronize
 												clsShared.Log("Updated " & x & " with " & name, False)
 												clsXMLDataBase.UpdateNode("Recurring", svals(m + 1),
 														"Description,Occurs,Month1,Date1,Year1,DayNum,Period,Time,Modified",
-														 svals(m + 2) & Chr(1) & svals(m + 3) & Chr(1) & svals(m + 4) & Chr(1) & svals(m + 5) & Chr(1) & svals(m + 6) & Chr(1) & svals(m + 7) & Chr(1) & svals(m + 8) & Chr(1) & svals(m + 9) & Chr(1) & svals(m + 10))
+														 svals(m + 2) & vbCtrlA & svals(m + 3) & vbCtrlA & svals(m + 4) & vbCtrlA & svals(m + 5) & vbCtrlA & svals(m + 6) & vbCtrlA & svals(m + 7) & vbCtrlA & svals(m + 8) & vbCtrlA & svals(m + 9) & vbCtrlA & svals(m + 10))
 											Else
 												clsShared.Log(x & " not modified, record inserted in a new location", False)
 												' The local record is first copied to a new record,
@@ -343,7 +343,7 @@ Public Class clsSynchronize
 											clsShared.Log("Updated " & x, False)
 											clsXMLDataBase.UpdateNode("Recurring", svals(m + 1),
 													  "Description,Occurs,Month1,Date1,Year1,DayNum,Period,Time,Modified",
-													   svals(m + 2) & Chr(1) & svals(m + 3) & Chr(1) & svals(m + 4) & Chr(1) & svals(m + 5) & Chr(1) & svals(m + 6) & Chr(1) & svals(m + 7) & Chr(1) & svals(m + 8) & Chr(1) & svals(m + 9) & Chr(1) & svals(m + 10))
+													   svals(m + 2) & vbCtrlA & svals(m + 3) & vbCtrlA & svals(m + 4) & vbCtrlA & svals(m + 5) & vbCtrlA & svals(m + 6) & vbCtrlA & svals(m + 7) & vbCtrlA & svals(m + 8) & vbCtrlA & svals(m + 9) & vbCtrlA & svals(m + 10))
 										End If
 									End If
 								End If
@@ -374,15 +374,15 @@ Public Class clsSynchronize
 							If svals(m + 3) <> "***deleted***" Then
 								clsXMLDataBase.InsertNode("Recurring",
 										   "ID,Description,Occurs,Month1,Date1,Year1,DayNum,Period,Time,Modified",
-										   svals(m + 1) & Chr(1) &
-										   svals(m + 2) & Chr(1) &
-										   svals(m + 3) & Chr(1) &
-										   svals(m + 4) & Chr(1) &
-										   svals(m + 5) & Chr(1) &
-										   svals(m + 6) & Chr(1) &
-										   svals(m + 7) & Chr(1) &
-										   svals(m + 8) & Chr(1) &
-										   svals(m + 9) & Chr(1) &
+										   svals(m + 1) & vbCtrlA &
+										   svals(m + 2) & vbCtrlA &
+										   svals(m + 3) & vbCtrlA &
+										   svals(m + 4) & vbCtrlA &
+										   svals(m + 5) & vbCtrlA &
+										   svals(m + 6) & vbCtrlA &
+										   svals(m + 7) & vbCtrlA &
+										   svals(m + 8) & vbCtrlA &
+										   svals(m + 9) & vbCtrlA &
 										   svals(m + 10))
 								clsShared.Log(name & " inserted, synchronized", False)
 							End If
@@ -453,7 +453,7 @@ Public Class clsSynchronize
 
 						UpdateNodeSync("Contact", svals(m + 1),
 									   "Name,Address,Contact,Connection,Birthday,Modified",
-									   svals(m + 2) & Chr(1) & svals(m + 3) & Chr(1) & svals(m + 4) & Chr(1) & svals(m + 5) & Chr(1) & svals(m + 6) & Chr(1) & svals(m + 7))
+									   svals(m + 2) & vbCtrlA & svals(m + 3) & vbCtrlA & svals(m + 4) & vbCtrlA & svals(m + 5) & vbCtrlA & svals(m + 6) & vbCtrlA & svals(m + 7))
 
 						saValues = clsXMLDataBase.SelectQuery("Contact", "ID", svals(m + 1), "Name,Modified")
 
@@ -498,7 +498,7 @@ Public Class clsSynchronize
 												clsShared.Log("Updated " & saValues(0, 0) & " with " & svals(m + 2), False)
 												clsXMLDataBase.UpdateNode("Contact", svals(m + 1),
 														"Name,Address,Contact,Connection,Birthday,Modified",
-														 svals(m + 2) & Chr(1) & svals(m + 3) & Chr(1) & svals(m + 4) & Chr(1) & svals(m + 5) & Chr(1) & svals(m + 6) & Chr(1) & svals(m + 7))
+														 svals(m + 2) & vbCtrlA & svals(m + 3) & vbCtrlA & svals(m + 4) & vbCtrlA & svals(m + 5) & vbCtrlA & svals(m + 6) & vbCtrlA & svals(m + 7))
 											Else
 												clsXMLDataBase.UpdateNode("Contact", svals(m + 1), "Modified", svals(m + 7))
 												clsShared.Log(saValues(0, 0) & " not modified, record inserted in a new location", False)
@@ -511,7 +511,7 @@ Public Class clsSynchronize
 											clsShared.Log("Updated " & saValues(0, 0), False)
 											clsXMLDataBase.UpdateNode("Contact", svals(m + 1),
 													   "Name,Address,Contact,Connection,Birthday,Modified",
-														svals(m + 2) & Chr(1) & svals(m + 3) & Chr(1) & svals(m + 4) & Chr(1) & svals(m + 5) & Chr(1) & svals(m + 6) & Chr(1) & svals(m + 7))
+														svals(m + 2) & vbCtrlA & svals(m + 3) & vbCtrlA & svals(m + 4) & vbCtrlA & svals(m + 5) & vbCtrlA & svals(m + 6) & vbCtrlA & svals(m + 7))
 										End If
 									End If
 								End If
@@ -540,7 +540,7 @@ Public Class clsSynchronize
 							If svals(m + 3) <> "***deleted***" Then
 								clsXMLDataBase.InsertNode("Contact",
 										   "ID,Name,Address,Contact,Connection,Birthday,Modified",
-										   svals(m + 1) & Chr(1) & svals(m + 2) & Chr(1) & svals(m + 3) & Chr(1) & svals(m + 4) & Chr(1) & svals(m + 5) & Chr(1) & svals(m + 6) & Chr(1) & svals(m + 7))
+										   svals(m + 1) & vbCtrlA & svals(m + 2) & vbCtrlA & svals(m + 3) & vbCtrlA & svals(m + 4) & vbCtrlA & svals(m + 5) & vbCtrlA & svals(m + 6) & vbCtrlA & svals(m + 7))
 								clsShared.Log(svals(m + 2) & " inserted, synchronized", False)
 							End If
 						End If
@@ -785,10 +785,10 @@ Public Class clsSynchronize
 								' stamp is newer, so the row goes to vlukeUpdate.php instead of
 								' another insert.
 								InsertNodeSync(tabl, sa(x, 0),
-								  "Description,Modified", sa(x, 1) & Chr(1) & "01/01/2008 12:00:00")
+								  "Description,Modified", sa(x, 1) & vbCtrlA & "01/01/2008 12:00:00")
 							Else
 								InsertNodeSync(tabl, sa(x, 0),
-								  "Name,Modified", sa(x, 1) & Chr(1) & "01/01/2008 12:00:00")
+								  "Name,Modified", sa(x, 1) & vbCtrlA & "01/01/2008 12:00:00")
 							End If
 
 							x -= 1
@@ -954,18 +954,18 @@ Public Class clsSynchronize
 			' then they will be lost forever when overwritten inthe update
 			clsXMLDataBase.InsertNodeAtEnd("Recurring",
 				  "Description,Occurs,Month1,Date1,Year1,DayNum,Period,Time",
-				   RecordVals(0, 0) & Chr(1) &
-				   RecordVals(0, 1) & Chr(1) &
-				   RecordVals(0, 2) & Chr(1) &
-				   RecordVals(0, 3) & Chr(1) &
-				   RecordVals(0, 4) & Chr(1) &
-				   RecordVals(0, 5) & Chr(1) &
-				   RecordVals(0, 6) & Chr(1) &
+				   RecordVals(0, 0) & vbCtrlA &
+				   RecordVals(0, 1) & vbCtrlA &
+				   RecordVals(0, 2) & vbCtrlA &
+				   RecordVals(0, 3) & vbCtrlA &
+				   RecordVals(0, 4) & vbCtrlA &
+				   RecordVals(0, 5) & vbCtrlA &
+				   RecordVals(0, 6) & vbCtrlA &
 				   RecordVals(0, 7))
 
 			clsXMLDataBase.UpdateNode("Recurring", sArray(i + 1),
 					   "Description,Occurs,Month1,Date1,Year1,DayNum,Period,Time,Modified",
-						sArray(i + 2) & Chr(1) & sArray(i + 3) & Chr(1) & sArray(i + 4) & Chr(1) & sArray(i + 5) & Chr(1) & sArray(i + 6) & Chr(1) & sArray(i + 7) & Chr(1) & sArray(i + 8) & Chr(1) & sArray(i + 9) & Chr(1) & sArray(i + 10))
+						sArray(i + 2) & vbCtrlA & sArray(i + 3) & vbCtrlA & sArray(i + 4) & vbCtrlA & sArray(i + 5) & vbCtrlA & sArray(i + 6) & vbCtrlA & sArray(i + 7) & vbCtrlA & sArray(i + 8) & vbCtrlA & sArray(i + 9) & vbCtrlA & sArray(i + 10))
 		ElseIf TableName = "Contact" Then
 
 			RecordVals =
@@ -980,19 +980,19 @@ Public Class clsSynchronize
 			' as there are for the duplicator one that relied on this update
 			' this time to provide the timestamp
 			clsXMLDataBase.InsertNodeAtEnd("Contact", "Name,Address,Contact,Connection,Birthday",
-					RecordVals(0, 0) & Chr(1) &
-					RecordVals(0, 1) & Chr(1) &
-					RecordVals(0, 2) & Chr(1) &
-					RecordVals(0, 3) & Chr(1) &
+					RecordVals(0, 0) & vbCtrlA &
+					RecordVals(0, 1) & vbCtrlA &
+					RecordVals(0, 2) & vbCtrlA &
+					RecordVals(0, 3) & vbCtrlA &
 					RecordVals(0, 4))
 
 			clsXMLDataBase.UpdateNode("Contact", sArray(i + 1),
 			   "Name,Address,Contact,Connection,Birthday,Modified",
-				 sArray(i + 2) & Chr(1) &
-				 sArray(i + 3) & Chr(1) &
-				 sArray(i + 4) & Chr(1) &
-				 sArray(i + 5) & Chr(1) &
-				 sArray(i + 6) & Chr(1) &
+				 sArray(i + 2) & vbCtrlA &
+				 sArray(i + 3) & vbCtrlA &
+				 sArray(i + 4) & vbCtrlA &
+				 sArray(i + 5) & vbCtrlA &
+				 sArray(i + 6) & vbCtrlA &
 				 sArray(i + 7))
 		End If
 

@@ -134,7 +134,7 @@ Public Class clsXMLDataBase
     End Function
 
     ''' <summary>
-    ''' Appends a record: Vals split on Chr(1) in Cols order. Without an ID in Cols it gets the
+    ''' Appends a record: Vals split on vbCtrlA in Cols order. Without an ID in Cols it gets the
     ''' table's highest ID + 1, and without Modified it is stamped with now.
     ''' </summary>
     Public Shared Sub InsertNode(ByVal TableName As String, ByVal Cols As String, ByVal Vals As String)
@@ -158,7 +158,7 @@ Public Class clsXMLDataBase
         Dim xmlDoc As New XmlDocument
         xmlDoc.Load(clsShared.EventXmlFile)
         Dim ColList() As String = Split(Cols, ",")
-        Dim ValList() As String = Split(Vals, Chr(1))
+        Dim ValList() As String = Split(Vals, vbCtrlA)
         Dim NewElement As XmlElement = xmlDoc.CreateElement(TableName)
 
         If Array.IndexOf(ColList, "ID") < 0 Then
@@ -189,7 +189,7 @@ Public Class clsXMLDataBase
         If UpdateElement Is Nothing Then Return
 
         Dim ColList() As String = Split(Cols, ",")
-        Dim ValList() As String = Split(Vals, Chr(1))
+        Dim ValList() As String = Split(Vals, vbCtrlA)
         For n As Integer = 0 To UBound(ColList)
             UpdateElement.SetAttribute(ColList(n), ValList(n))
         Next

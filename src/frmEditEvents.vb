@@ -123,11 +123,11 @@ Public Class frmEditEvents
         strFieldVals = String.Empty
 
         strFieldList = "Description,Occurs,Time"
-        strFieldVals = txtEvent.Text & Chr(1) & cboEvType.Text
+        strFieldVals = txtEvent.Text & vbCtrlA & cboEvType.Text
         If chkStartTime.Checked Then
-            strFieldVals = strFieldVals & Chr(1) & cboHour.Text & ":" & cboMin.Text & " " & cboAmPm.Text
+            strFieldVals = strFieldVals & vbCtrlA & cboHour.Text & ":" & cboMin.Text & " " & cboAmPm.Text
         Else
-            strFieldVals = strFieldVals & Chr(1) & String.Empty
+            strFieldVals = strFieldVals & vbCtrlA & String.Empty
         End If
         ' Uses the same type grouping as CheckForChanges and SetSaveValues.
         If strEventType <> "day" AndAlso strEventType <> "week" AndAlso strEventType <> "month" AndAlso strEventType <> "1-4 week day of month" Then
@@ -135,35 +135,35 @@ Public Class frmEditEvents
                 strFieldList = strFieldList & ",Month1,Date1"
                 ' Month and day are stored 1-based from the combo indexes, and the year as its
                 ' text. Names in strFieldList and values in strFieldVals must stay in the same
-                ' order, with values separated by Chr(1).
-                strFieldVals = strFieldVals & Chr(1) & cboMth.SelectedIndex + 1 & Chr(1) & cboDate1.SelectedIndex + 1
+                ' order, with values separated by vbCtrlA.
+                strFieldVals = strFieldVals & vbCtrlA & cboMth.SelectedIndex + 1 & vbCtrlA & cboDate1.SelectedIndex + 1
             Else
                 strFieldList = strFieldList & ",Month1,Date1,Year1"
-                strFieldVals = strFieldVals & Chr(1) & cboMth.SelectedIndex + 1 & Chr(1) & cboDate1.SelectedIndex + 1 & Chr(1) & cboYear.Text
+                strFieldVals = strFieldVals & vbCtrlA & cboMth.SelectedIndex + 1 & vbCtrlA & cboDate1.SelectedIndex + 1 & vbCtrlA & cboYear.Text
             End If
         End If
         Select Case strEventType
             Case "2,3,4,etc. days", "day for a period", "2,3,4,etc. months"
                 strFieldList = strFieldList & ",Period"
-                strFieldVals = strFieldVals & Chr(1) & txtNum.Text
+                strFieldVals = strFieldVals & vbCtrlA & txtNum.Text
             Case "week"
                 strFieldList = strFieldList & ",DayNum"
-                strFieldVals = strFieldVals & Chr(1) & cboWeek.SelectedIndex + 1
+                strFieldVals = strFieldVals & vbCtrlA & cboWeek.SelectedIndex + 1
             Case "2,3,4,etc. weeks"
                 strFieldList = strFieldList & ",Period,DayNum"
-                strFieldVals = strFieldVals & Chr(1) & txtNum.Text & Chr(1) & cboWeek.SelectedIndex + 1
+                strFieldVals = strFieldVals & vbCtrlA & txtNum.Text & vbCtrlA & cboWeek.SelectedIndex + 1
             Case "month"
                 strFieldList = strFieldList & ",Date1"
-                strFieldVals = strFieldVals & Chr(1) & cboDate2.SelectedIndex + 1
+                strFieldVals = strFieldVals & vbCtrlA & cboDate2.SelectedIndex + 1
             Case "1-4 week day of month"
                 strFieldList = strFieldList & ",Month1,Date1,DayNum"
                 ' For this type Date1 holds the ordinal, 1 = First to 5 = Last, not a day. Month1
                 ' is 13 when "all" is selected, because "all" is appended after the twelve months
                 ' at index 12.
-                strFieldVals = strFieldVals & Chr(1) & cboMth.SelectedIndex + 1 & Chr(1) & cboDate3.SelectedIndex + 1 & Chr(1) & cboWeek.SelectedIndex + 1
+                strFieldVals = strFieldVals & vbCtrlA & cboMth.SelectedIndex + 1 & vbCtrlA & cboDate3.SelectedIndex + 1 & vbCtrlA & cboWeek.SelectedIndex + 1
             Case "a last week day"
                 strFieldList = strFieldList & ",DayNum"
-                strFieldVals = strFieldVals & Chr(1) & cboWeek.SelectedIndex + 1
+                strFieldVals = strFieldVals & vbCtrlA & cboWeek.SelectedIndex + 1
         End Select
         ' With neither flag set nothing is written, but the list and baseline are still refreshed.
         If mblnIsEditing Then
