@@ -118,9 +118,7 @@ Public Class frmEditEvents
         'This code saves a recurring event to the database
         Dim strFieldList As String
         Dim strEventType As String = cboEvType.Text
-        Dim strFieldVals As String = String.Empty
-        strFieldList = String.Empty
-        strFieldVals = String.Empty
+        Dim strFieldVals As String
 
         strFieldList = "Description,Occurs,Time"
         strFieldVals = txtEvent.Text & vbCtrlA & cboEvType.Text
@@ -238,7 +236,7 @@ Public Class frmEditEvents
         cboWeek.DropDownStyle = ComboBoxStyle.DropDownList
 
         ' "12" goes first so hours run 12, 1 to 11. SetCtlsValues selects hours by text.
-        cboHour.Items.Add(CType(12, String))
+        cboHour.Items.Add("12")
         For i = 1 To 11
             cboHour.Items.Add(i.ToString())
         Next
@@ -403,8 +401,7 @@ Public Class frmEditEvents
                 Dim intFirst As Integer
                 Dim intLast As Integer
                 If cboDate3.SelectedIndex = 4 Then
-                    Dim intLastDay As Integer = Date.DaysInMonth(dtMonth.Year, dtMonth.Month) Mod 7
-                    intExtra = intLastDay
+                    intExtra = Date.DaysInMonth(dtMonth.Year, dtMonth.Month) Mod 7
                     intWkNum = 3
                 End If
                 ' The scan window counts offsets from the 1st and includes both ends. First covers
@@ -599,7 +596,7 @@ Public Class frmEditEvents
         cboMth.Visible = False
         ' "all" belongs only to the nth-weekday type, which adds it back below at index 12.
         ' Removing an absent item has no effect.
-        cboMth.Items.Remove(CType("all", Object))
+        cboMth.Items.Remove("all")
         lblDays.Left = 287
         cboDate1.Visible = False
         cboYear.Visible = False
@@ -716,7 +713,7 @@ Public Class frmEditEvents
                 cboDate2.Visible = True
                 chkStartTime.Visible = True
             Case "1-4 week day of month"
-                cboMth.Items.Add(CType("all", Object))
+                cboMth.Items.Add("all")
                 lblEventType.Text = "The event above occurs every"
                 cboWeek.Top = 1
                 cboWeek.Left = 321
