@@ -17,7 +17,6 @@ Public Class frmQuikMonth
         Dim eventDay, onceEvent, monthEvent As Date
         Dim aCount As Integer
         Dim bCount As Integer
-        Dim bol As Boolean
         Dim eventL As Date
 
         'once
@@ -126,7 +125,6 @@ Public Class frmQuikMonth
 
         'last before 
         If myLastBefore IsNot Nothing Then
-            bol = False
             For i = 0 To UBound(myLastBefore)
                 ' Each February row with a day of 29 or more is rewritten, to 28 or 29 for the
                 ' shown year, so that the date built below exists. The write goes into the
@@ -134,7 +132,6 @@ Public Class frmQuikMonth
                 If Val(myLastBefore(i, 1)) >= 29 AndAlso Val(myLastBefore(i, 0)) = 2 Then
                     'look here
                     myLastBefore(i, 1) = Date.DaysInMonth(eventDay.Year, 2).ToString
-                    bol = True
                 End If
                 'If last target day is different in different year it will be in the list once or twice in a four-year period
                 eventL = clsShared.ConvertEn_US_ToDate(myLastBefore(i, 0) & "," & myLastBefore(i, 1) & "," & eventDay.Year.ToString)
@@ -171,7 +168,6 @@ Public Class frmQuikMonth
         Dim periodEvent As Date
         Dim aCount As Integer
         Dim bCount As Integer
-        Dim bol As Boolean
         Dim eventL As Date
 
 
@@ -295,12 +291,10 @@ Public Class frmQuikMonth
             strDays = "Description,Month1,Date1,DayNum,Time"
             results = clsXMLDataBase.SelectQuery("Recurring", "Occurs", "a last week day", strDays)
             If results IsNot Nothing Then
-                bol = False
                 For i = 0 To UBound(results)
                     If Val(results(i, 2)) >= 29 AndAlso Val(results(i, 1)) = 2 Then
                         'look here
                         results(i, 2) = Date.DaysInMonth(searchDay.Year, 2).ToString
-                        bol = True
                     End If
                     'If last target day is different in different year it will be in the list once or twice in a four-year period
                     eventL = clsShared.ConvertEn_US_ToDate(results(i, 1) & "," & results(i, 2) & "," & searchDay.Year.ToString)
@@ -469,7 +463,7 @@ Public Class frmQuikMonth
         clsShared.EventForm.DoList(0)
     End Sub
 
-    Private Sub frmQuiMonth_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmQuikMonth_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim startDate As Date
         Dim startWeek As Integer
         Dim skipDays As Integer
