@@ -7,19 +7,19 @@ Public Class frmTips
         InitializeComponent()
     End Sub
 
-    Private Sub frmSplashTips_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim bmpClone As New PictureBox
+    Private Sub frmTips_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim PictureBox2 As New PictureBox
         Dim strFile As String = clsShared.GetFileInAppPath("Tips.rtf")
 
         clsShared.SetTheme(Me)
         Try
             'this is for the tips form
-            bmpClone.Image = Me.PictureBox1.Image
+            PictureBox2.Image = Me.PictureBox1.Image
             ' The side image is 397 pixels tall; this copy tiles it below the original for heights
             ' up to 794.
-            bmpClone.Location = New Point(0, 397)
-            bmpClone.Size = New Size(161, 397)
-            Panel1.Controls.Add(bmpClone)
+            PictureBox2.Location = New Point(0, 397)
+            PictureBox2.Size = New Size(161, 397)
+            Panel1.Controls.Add(PictureBox2)
 
             If Len(strFile) = 0 Then
                 MsgBox("Could not find Tips.rtf")
@@ -36,7 +36,7 @@ Public Class frmTips
         End Try
     End Sub
 
-    Private Sub frmSplashTips_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
+    Private Sub frmTips_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         If PictureBox3 Is Nothing Then
             ' A third tile is added once, when the form grows past two tiles (2 × 397 = 794).
             If Me.Height > 794 Then
