@@ -104,6 +104,19 @@ Public Module clsShared
         End If
     End Sub
 
+    ''' <summary>
+    ''' Clears a bound list's selection. Under Mono, -1 set from a later entry selects the first
+    ''' entry instead, so the first is selected first, unseen by the list's handler.
+    ''' </summary>
+    Public Sub ClearSelection(ByVal lst As ListBox, ByVal handler As EventHandler)
+        If lst.SelectedIndex > 0 Then
+            RemoveHandler lst.SelectedIndexChanged, handler
+            lst.SelectedIndex = 0
+            AddHandler lst.SelectedIndexChanged, handler
+        End If
+        lst.SelectedIndex = -1
+    End Sub
+
     Public Function FileDate(ByVal strPath As String) As Date
         Return IO.File.GetLastWriteTime(strPath)
     End Function

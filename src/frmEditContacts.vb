@@ -372,7 +372,7 @@ Public Class frmEditContacts
 		If Not mblnIsStarting AndAlso Not SavePrompt() Then
 			mblnIsStarting = True
 			If mblnIsAdding Then
-				lstSel.SelectedIndex = -1
+				clsShared.ClearSelection(lstSel, AddressOf lstSel_SelectedIndexChanged)
 			Else
 				lstSel.SelectedIndex = mintSelIdx
 			End If
@@ -466,7 +466,7 @@ Public Class frmEditContacts
 		' Setting -1 raises the selection event, which may prompt for pending changes and then
 		' clears the fields. The snapshot is taken after that, so Save stays off until something
 		' is typed.
-		lstSel.SelectedIndex = -1
+		clsShared.ClearSelection(lstSel, AddressOf lstSel_SelectedIndexChanged)
 		mblnIsAdding = True
 		mblnIsEditing = False
 

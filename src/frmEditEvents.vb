@@ -970,7 +970,7 @@ Public Class frmEditEvents
         If Not mblnIsStarting AndAlso Not SavePrompt() Then
             mblnIsStarting = True
             If mblnIsAdding Then
-                lstSel.SelectedIndex = -1
+                clsShared.ClearSelection(lstSel, AddressOf lstSel_SelectedIndexChanged)
             Else
                 lstSel.SelectedIndex = mintSelIdx
             End If
@@ -1076,7 +1076,7 @@ Public Class frmEditEvents
     ''' </summary>
     Public Sub ClearCtls()
         'This routine clears the selection and readies the form for a new event
-        lstSel.SelectedIndex = -1
+        clsShared.ClearSelection(lstSel, AddressOf lstSel_SelectedIndexChanged)
         mblnIsAdding = True
         mblnIsEditing = False
         mstrCtlValues = ""

@@ -29,6 +29,8 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub EventsEditorAddsAWeeklyEventToTheWeekAndClosesFromTheMainButton()
+        clsXMLDataBase.InsertNode("Recurring", "Description,Occurs", Vals("Book club|day"))
+        clsXMLDataBase.InsertNode("Recurring", "Description,Occurs", Vals("Piano lesson|day"))
         Dim frmMain As frmEvents = StartMain("Home")
         AddWeeklyEvent(frmMain)
 
@@ -40,6 +42,10 @@ Public Class MainWindowTests
         frm.chkStartTime.Checked = True
         frm.cmdCancel.PerformClick()
         Assert.False(frm.chkStartTime.Checked)
+        ' Add from the last of three entries gives an empty form with nothing selected.
+        frm.cmdAddNew.PerformClick()
+        Assert.Equal(-1, frm.lstSel.SelectedIndex)
+        Assert.Equal("", frm.txtEvent.Text)
         Assert.StartsWith("Close", frmMain.cmdEdit.Text)
         Assert.False(frmMain.EventsToolStripMenuItem.Enabled)
         frmMain.cmdEdit.PerformClick()
@@ -85,11 +91,16 @@ Public Class MainWindowTests
     <Fact>
     Public Sub ContactsSearchBoxShowsTheContactItHighlights()
         AddBirthday(StartMain("Home"))
+        clsXMLDataBase.InsertNode("Contact", "Name,Birthday", Vals("Carl Adams|N/A"))
         clsShared.EventForm.ContactsToolStripMenuItem.PerformClick()
         Dim frm As frmEditContacts = OpenForm(Of frmEditContacts)()
         frm.cmdAddNew.PerformClick()
         frm.txtName.Text = "Bob Smith"
         frm.cmdSave.PerformClick()
+        ' Add from the last of three contacts gives an empty form with nothing selected.
+        frm.cmdAddNew.PerformClick()
+        Assert.Equal(-1, frm.lstSel.SelectedIndex)
+        Assert.Equal("", frm.txtName.Text)
         frm.txtSearch.Text = "ann"
         Assert.Equal("Ann Lee", frm.txtName.Text)
     End Sub
