@@ -539,6 +539,9 @@ Public Class frmQuikMonth
         Dim lbl As Label
         Dim bn As Date
 
+        ' Under Mono, setting BorderStyle recreates the label's window, and the new window under
+        ' the pointer raises MouseEnter again; the label that already has the border is left as it is.
+        If CType(sender, Label).BorderStyle = BorderStyle.FixedSingle Then Exit Sub
         Dim ctl As Control
         For Each ctl In Me.Controls
             ' At most one label carries the hover border at a time, so the loop stops at the first

@@ -63,6 +63,16 @@ Public Class MainWindowTests
         Dim frm As frmQuikMonth = OpenForm(Of frmQuikMonth)()
         Assert.Equal(Color.DarkRed, frm.Controls(mdtBirthday.Month & "/" & mdtBirthday.Day & "/" & mdtBirthday.Year).BackColor)
         If mdtBirthday = Today Then Assert.Contains("Ann Lee's birthday", frm.txtEvnt.Text)
+        ' A second MouseEnter on the hovered day keeps its window, and a click lists its week.
+        Dim dtNext As Date = Today.AddDays(1)
+        Dim lbl As Control = frm.Controls(dtNext.Month & "/" & dtNext.Day & "/" & dtNext.Year)
+        Dim intFlags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(Control).GetMethod("OnMouseEnter", intFlags).Invoke(lbl, {EventArgs.Empty})
+        Dim hWnd As IntPtr = lbl.Handle
+        GetType(Control).GetMethod("OnMouseEnter", intFlags).Invoke(lbl, {EventArgs.Empty})
+        Assert.Equal(hWnd, lbl.Handle)
+        GetType(Control).GetMethod("OnMouseClick", intFlags).Invoke(lbl, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+        Assert.Equal("Week of " & Format(dtNext, "MMM d, yyyy"), frmMain.Text)
     End Sub
 
     <Fact>
